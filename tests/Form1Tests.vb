@@ -28,7 +28,7 @@ Public Class Form1Tests
 
     ' Starts the device stand-in, checks lo and scans
     Private Sub ScanDevice()
-        If device Is Nothing Then device = New Device({"10.1.2.3", "255.255.255.0", "10.1.2.1", "00-11-22-33-44-AA", "Sensor-A", "FW 1.2", "123456"})
+        device = New Device({"10.1.2.3", "255.255.255.0", "10.1.2.1", "00-11-22-33-44-AA", "Sensor-A", "FW 1.2", "123456"})
         ClickLoopback(True)
         form.scan_button.PerformClick()
     End Sub
