@@ -164,69 +164,73 @@ Public Class Form1
                     snd_client.Close()
 
                     rcv_client.Client.ReceiveTimeout = 100                                                          ' Set timeout
-                    rcv_data = rcv_client.Receive(rcv_ep)                                                           ' Receive the answer of the device to our request
+                    Do                                                                                              ' Read the answers until none comes within the timeout
+                        rcv_data = rcv_client.Receive(rcv_ep)                                                           ' Receive the answer of the device to our request
 
-                    ' Drecypher the data
-                    qq = &H2A
-                    For jjr As Integer = 0 To 57
-                        rcv_data(jjr) = rcv_data(jjr) Xor qq
-                        If qq > 233 + 5 Then
-                            qq = (17 - (256 - qq))
-                        Else
-                            qq = qq + 17
-                        End If
-                    Next
-
-                    ' If data is from us (has a valid crc32 checksum)
-                    If CRC32(rcv_data, 58) = 0 Then
-                        ' Do we have this device already in the list ?
-
-                        For jj As Integer = 0 To devices_grid.Rows.Count - 1
-                            If devices_grid.Rows(jj).Cells(1).Value = rcv_data(0) & "." & rcv_data(1) & "." & rcv_data(2) & "." & rcv_data(3) Then
-                                ffound = True
-                                Exit For
+                        ' Drecypher the data
+                        qq = &H2A
+                        For jjr As Integer = 0 To 57
+                            rcv_data(jjr) = rcv_data(jjr) Xor qq
+                            If qq > 233 + 5 Then
+                                qq = (17 - (256 - qq))
+                            Else
+                                qq = qq + 17
                             End If
                         Next
 
-                        ' If not found the device already in the list
-                        If ffound = False Then
+                        ' If data is from us (has a valid crc32 checksum)
+                        If CRC32(rcv_data, 58) = 0 Then
+                            ' Do we have this device already in the list ?
+                            ffound = False
+
                             For jj As Integer = 0 To devices_grid.Rows.Count - 1
-                                If devices_grid.Rows(jj).Cells(1).Value = "" Then
-                                    For jji As Integer = 0 To 3
-                                        ipadr(jj, jji) = rcv_data(jji)
-                                        subnet(jj, jji) = rcv_data(jji + 4)
-                                        gateway(jj, jji) = rcv_data(jji + 8)
-                                    Next
-
-                                    ' Extract data from message and enter them into our array ipadr, subnet, gateway          
-                                    devices_grid.Rows(jj).Cells(1).Value = rcv_data(0) & "." & rcv_data(1) & "." & rcv_data(2) & "." & rcv_data(3)
-                                    devices_grid.Rows(jj).Cells(2).Value = Format(rcv_data(12), "X2") & "-" & Format(rcv_data(13), "X2") & "-" & Format(rcv_data(14), "X2") & "-" & Format(rcv_data(15), "X2") & "-" & Format(rcv_data(16), "X2") & "-" & Format(rcv_data(17), "X2")
-                                    devices_grid.Rows(jj).Cells(3).Value = ""
-                                    For jji As Integer = 18 To 33
-                                        devices_grid.Rows(jj).Cells(3).Value = devices_grid.Rows(jj).Cells(3).Value & Chr(rcv_data(jji))
-                                    Next
-
-                                    devices_grid.Rows(jj).Cells(4).Value = ""
-                                    For jji As Integer = 34 To 49
-                                        devices_grid.Rows(jj).Cells(4).Value = devices_grid.Rows(jj).Cells(4).Value & Chr(rcv_data(jji))
-                                    Next
-
-                                    b4 = rcv_data(50)
-                                    b3 = rcv_data(51)
-                                    b2 = rcv_data(52)
-                                    b1 = rcv_data(53)
-
-                                    devices_grid.Rows(jj).Cells(5).Value = (b4 << 24) + (b3 << 16) + (b2 << 8) + b1
-                                    devices_grid.Rows(jj).Cells(6).Value = "Go to website"
-                                    devices_grid.Enabled = True
-                                    devices_grid.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+                                If devices_grid.Rows(jj).Cells(1).Value = rcv_data(0) & "." & rcv_data(1) & "." & rcv_data(2) & "." & rcv_data(3) Then
+                                    ffound = True
                                     Exit For
                                 End If
                             Next
-                        End If
 
-                    End If
+                            ' If not found the device already in the list
+                            If ffound = False Then
+                                For jj As Integer = 0 To devices_grid.Rows.Count - 1
+                                    If devices_grid.Rows(jj).Cells(1).Value = "" Then
+                                        For jji As Integer = 0 To 3
+                                            ipadr(jj, jji) = rcv_data(jji)
+                                            subnet(jj, jji) = rcv_data(jji + 4)
+                                            gateway(jj, jji) = rcv_data(jji + 8)
+                                        Next
+
+                                        ' Extract data from message and enter them into our array ipadr, subnet, gateway          
+                                        devices_grid.Rows(jj).Cells(1).Value = rcv_data(0) & "." & rcv_data(1) & "." & rcv_data(2) & "." & rcv_data(3)
+                                        devices_grid.Rows(jj).Cells(2).Value = Format(rcv_data(12), "X2") & "-" & Format(rcv_data(13), "X2") & "-" & Format(rcv_data(14), "X2") & "-" & Format(rcv_data(15), "X2") & "-" & Format(rcv_data(16), "X2") & "-" & Format(rcv_data(17), "X2")
+                                        devices_grid.Rows(jj).Cells(3).Value = ""
+                                        For jji As Integer = 18 To 33
+                                            devices_grid.Rows(jj).Cells(3).Value = devices_grid.Rows(jj).Cells(3).Value & Chr(rcv_data(jji))
+                                        Next
+
+                                        devices_grid.Rows(jj).Cells(4).Value = ""
+                                        For jji As Integer = 34 To 49
+                                            devices_grid.Rows(jj).Cells(4).Value = devices_grid.Rows(jj).Cells(4).Value & Chr(rcv_data(jji))
+                                        Next
+
+                                        b4 = rcv_data(50)
+                                        b3 = rcv_data(51)
+                                        b2 = rcv_data(52)
+                                        b1 = rcv_data(53)
+
+                                        devices_grid.Rows(jj).Cells(5).Value = (b4 << 24) + (b3 << 16) + (b2 << 8) + b1
+                                        devices_grid.Rows(jj).Cells(6).Value = "Go to website"
+                                        devices_grid.Enabled = True
+                                        devices_grid.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+                                        Exit For
+                                    End If
+                                Next
+                            End If
+
+                        End If
+                    Loop
                 Catch ex As Exception
+                    If snd_client IsNot Nothing Then snd_client.Close()
                 End Try
 
             Next
@@ -234,7 +238,7 @@ Public Class Form1
         Catch ex As Exception
         End Try
 
-        rcv_client.Close()
+        If rcv_client IsNot Nothing Then rcv_client.Close()
     End Sub
 
 
@@ -601,6 +605,7 @@ Public Class Form1
             End If
         Next
 
+        Dim sent As Boolean = False         ' Set when the data left through one of the interfaces
         For Each i In CheckedListBox2.CheckedIndices
             Try
                 Dim snd_ep As New IPEndPoint(IPAddress.Parse(CheckedListBox2.Items.Item(i).ToString), 60000)    ' Client endpoint. This is the device or the MCU
@@ -611,11 +616,13 @@ Public Class Form1
                 snd_client.EnableBroadcast = True                                                               ' Send broacast message
                 snd_client.Send(snd_data, 20, rcv_ep)
                 snd_client.Close()
+                sent = True
             Catch ex As Exception
                 snd_client.Close()
+                MsgBox("The new IP address could not be sent from " & CheckedListBox2.Items.Item(i).ToString & ":" + vbCrLf + ex.Message, MsgBoxStyle.MsgBoxSetForeground Or MsgBoxStyle.Critical)
             End Try
         Next
-        MsgBox("New IP address was sent to the device." + vbCrLf + "Please wait for the device to restart and then perform a new scan", MsgBoxStyle.MsgBoxSetForeground Or MsgBoxStyle.Information)
+        If sent Then MsgBox("New IP address was sent to the device." + vbCrLf + "Please wait for the device to restart and then perform a new scan", MsgBoxStyle.MsgBoxSetForeground Or MsgBoxStyle.Information)
 
     End Sub
 

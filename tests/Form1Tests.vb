@@ -77,19 +77,23 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Scan_ListsTheDevice()
+    Public Sub Scan_ListsEachDevice()
+        Dim second As New Device({"10.1.2.4", "255.255.255.0", "10.1.2.1", "00-11-22-33-44-BB", "Sensor-B", "FW 1.3", "654321"})
         ScanDevice()
-        Assert.Equal("10.1.2.3", Cell(0, 1))
-        Assert.Equal("00-11-22-33-44-AA", Cell(0, 2))
-        Assert.Equal("Sensor-A".PadRight(16), Cell(0, 3))
-        Assert.Equal("FW 1.2".PadRight(16), Cell(0, 4))
-        Assert.Equal("123456", Cell(0, 5))
-        Assert.Equal("Go to website", Cell(0, 6))
-        Assert.Equal("", Cell(1, 1))
+        second.Close()
+        Dim row As Integer = If(Cell(0, 1) = "10.1.2.3", 0, 1)      ' the two answers come in either order
+        Assert.Equal("10.1.2.3", Cell(row, 1))
+        Assert.Equal("00-11-22-33-44-AA", Cell(row, 2))
+        Assert.Equal("Sensor-A".PadRight(16), Cell(row, 3))
+        Assert.Equal("FW 1.2".PadRight(16), Cell(row, 4))
+        Assert.Equal("123456", Cell(row, 5))
+        Assert.Equal("Go to website", Cell(row, 6))
+        Assert.Equal("10.1.2.4", Cell(1 - row, 1))
+        Assert.Equal("", Cell(2, 1))
     End Sub
 
-    <Fact>
-    Public Sub Scan_IgnoresAnAnswerWithAWrongCrc()
+    ' Scans lo while a fake device on port 60001 answers with these datagrams, in this order
+    Private Sub ScanWithAnswers(ParamArray answers()() As Byte)
         Using fake As New Net.Sockets.UdpClient(60001)
             fake.Client.ReceiveTimeout = 5000
             Dim answer As New Threading.Thread(Sub()
@@ -97,7 +101,9 @@ Public Class Form1Tests
                                                    Try
                                                        fake.Receive(sender)
                                                        Threading.Thread.Sleep(40)
-                                                       fake.Send(New Byte(57) {}, 58, sender)      ' 58 bytes that fail the CRC32
+                                                       For Each a In answers
+                                                           fake.Send(a, a.Length, sender)
+                                                       Next
                                                    Catch ex As Net.Sockets.SocketException
                                                    End Try
                                                End Sub)
@@ -106,8 +112,40 @@ Public Class Form1Tests
             form.scan_button.PerformClick()
             answer.Join()
         End Using
+    End Sub
+
+    ' The coded answer of the device stand-in to a scan, with this IP address
+    Private Function AnswerOf(ip As String) As Byte()
+        Dim dev As New Device({ip, "255.255.255.0", "10.1.2.1", "00-11-22-33-44-AA", "Sensor-A", "FW 1.2", "123456"})
+        Using asker As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
+            asker.Send({}, 0, New Net.IPEndPoint(Net.IPAddress.Loopback, 60001))
+            AnswerOf = asker.Receive(New Net.IPEndPoint(Net.IPAddress.Any, 0))
+        End Using
+        dev.Close()
+    End Function
+
+    <Fact>
+    Public Sub Scan_IgnoresAnAnswerWithAWrongCrc()
+        ScanWithAnswers(New Byte(57) {})        ' 58 bytes that fail the CRC32
         Assert.Equal("", Cell(0, 1))
         Assert.False(form.devices_grid.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Scan_ListsANewDeviceAfterARepeatedAnswer()
+        Dim first As Byte() = AnswerOf("10.1.2.3"), second As Byte() = AnswerOf("10.1.2.4")
+        ScanWithAnswers(first, first, second)
+        Assert.Equal({"10.1.2.3", "10.1.2.4", ""}, {Cell(0, 1), Cell(1, 1), Cell(2, 1)})
+    End Sub
+
+    <Fact>
+    Public Sub Scan_WithItsPortTaken_ListsNothing()
+        Using holder As New Net.Sockets.UdpClient()
+            holder.Client.SetSocketOption(Net.Sockets.SocketOptionLevel.Socket, Net.Sockets.SocketOptionName.ReuseAddress, False)
+            holder.Client.Bind(New Net.IPEndPoint(Net.IPAddress.Any, 60000))
+            ScanDevice()
+        End Using
+        Assert.Equal("", Cell(0, 1))
     End Sub
 
     <Fact>
