@@ -171,7 +171,7 @@ Public Class Form1
                         qq = &H2A
                         For jjr As Integer = 0 To 57
                             rcv_data(jjr) = rcv_data(jjr) Xor qq
-                            If qq > 233 + 5 Then
+                            If qq > 238 Then
                                 qq = (17 - (256 - qq))
                             Else
                                 qq = qq + 17
