@@ -22,7 +22,7 @@ Public Class Form1
 
         For i = 0 To len - 1
             For j = 7 To 0 Step -1   ' Do for every bit
-                If CBool(((crc >> 31) And &H1) <> ((bytes(i) >> (j And 7)) And &H1)) Then
+                If ((crc >> 31) And &H1) <> ((bytes(i) >> (j And 7)) And &H1) Then
                     crc <<= 1
                     crc = crc Xor poly
                 Else
@@ -47,31 +47,31 @@ Public Class Form1
             .ColumnCount = 7                                         ' Columns: "No.", "IP-Address", "MAC", "Device", "FW", "SN", "ACTION"
             .Columns(0).Width = 40                                   ' Column "No." width
             .Columns(0).Name = "No."                                 ' Column "No." name
-            .Columns(0).SortMode = False                             ' Disable sorting
+            .Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(0).ReadOnly = True                              ' Cannot change element
             .Columns(1).Width = 120                                  ' Column "IP-Address" width
             .Columns(1).Name = "IP-Address"                          ' Column "IP-Address" name
-            .Columns(1).SortMode = False                             ' Disable sorting
+            .Columns(1).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(1).ReadOnly = False                             ' Element is changeable
             .Columns(2).Width = 120                                  ' Column "MAC" width
             .Columns(2).Name = "MAC"                                 ' Column "MAC" name
-            .Columns(2).SortMode = False                             ' Disable sorting
+            .Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(2).ReadOnly = True                              ' Cannot change element
             .Columns(3).Width = 120                                  ' Column "Device name" width
             .Columns(3).Name = "Device"                              ' Column "Device" name
-            .Columns(3).SortMode = False                             ' Disable sorting
+            .Columns(3).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(3).ReadOnly = True                              ' Cannot change element
             .Columns(4).Width = 120                                  ' Column "FW version" width
             .Columns(4).Name = "FW"                                  ' Column "FW" name
-            .Columns(4).SortMode = False                             ' Disable sorting
+            .Columns(4).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(4).ReadOnly = True                              ' Cannot change element
             .Columns(5).Width = 120                                  ' Column "Serial Number" width
             .Columns(5).Name = "SN"                                  ' Column "SN" name
-            .Columns(5).SortMode = False                             ' Disable sorting
+            .Columns(5).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(5).ReadOnly = True                              ' Cannot change element
             .Columns(6).Width = 120                                  ' Column "Action" width
             .Columns(6).Name = "Action"                              ' Column "Action" name
-            .Columns(6).SortMode = False                             ' Disable sorting
+            .Columns(6).SortMode = DataGridViewColumnSortMode.NotSortable    ' Disable sorting
             .Columns(6).ReadOnly = True                              ' Cannot change element
         End With
 
@@ -566,10 +566,10 @@ Public Class Form1
     Private Sub write_button_Click(sender As Object, e As EventArgs) Handles write_button.Click
         Dim qq As Byte                      ' Spare byte
 
-        snd_data(0) = Val(ipadr(selected_device, 0))
-        snd_data(1) = Val(ipadr(selected_device, 1))
-        snd_data(2) = Val(ipadr(selected_device, 2))
-        snd_data(3) = Val(ipadr(selected_device, 3))
+        snd_data(0) = ipadr(selected_device, 0)
+        snd_data(1) = ipadr(selected_device, 1)
+        snd_data(2) = ipadr(selected_device, 2)
+        snd_data(3) = ipadr(selected_device, 3)
 
         snd_data(4) = Val(ip_addr1.Text)
         snd_data(5) = Val(ip_addr2.Text)
