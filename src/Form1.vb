@@ -97,7 +97,7 @@ Public Class Form1
     End Sub
 
     Private Sub scan_Click(sender As Object, e As EventArgs) Handles scan_button.Click
-        Dim qq As Byte                       ' Spare byte
+        Dim xor_key As Byte                  ' Key of the XOR coding
         Dim ffound As Boolean                ' this flag is set when we found one device 
         Dim b4, b3, b2, b1 As UInt32
 
@@ -154,7 +154,7 @@ Public Class Form1
             ' Find the relivant (checked) network interfaces and scan them
             For Each i In CheckedListBox2.CheckedIndices
                 Try
-                    Dim snd_ep As New IPEndPoint(IPAddress.Parse(CheckedListBox2.Items.Item(i).ToString), 60000)    ' Client endpoint. This is the device or the MCU
+                    Dim snd_ep As New IPEndPoint(IPAddress.Parse(CheckedListBox2.Items.Item(i).ToString), 60000)    ' Local endpoint: the checked address of this machine
                     Dim dst_ep As New IPEndPoint(IPAddress.Parse("255.255.255.255"), 60001)                         ' Client destination endpoint
 
                     ' Set the client connection
@@ -168,13 +168,13 @@ Public Class Form1
                         rcv_data = rcv_client.Receive(rcv_ep)                                                           ' Receive the answer of the device to our request
 
                         ' Drecypher the data
-                        qq = &H2A
+                        xor_key = &H2A
                         For jjr As Integer = 0 To 57
-                            rcv_data(jjr) = rcv_data(jjr) Xor qq
-                            If qq > 238 Then
-                                qq = (17 - (256 - qq))
+                            rcv_data(jjr) = rcv_data(jjr) Xor xor_key
+                            If xor_key > 238 Then
+                                xor_key = (17 - (256 - xor_key))
                             Else
-                                qq = qq + 17
+                                xor_key = xor_key + 17
                             End If
                         Next
 
@@ -242,7 +242,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub devices_grid_clickEnter(sender As Object, e As DataGridViewCellEventArgs) Handles devices_grid.CellClick
+    Private Sub devices_grid_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles devices_grid.CellClick
 
         Try
 
@@ -564,7 +564,7 @@ Public Class Form1
     End Sub
 
     Private Sub write_button_Click(sender As Object, e As EventArgs) Handles write_button.Click
-        Dim qq As Byte                      ' Spare byte
+        Dim xor_key As Byte                 ' Key of the XOR coding
 
         snd_data(0) = ipadr(selected_device, 0)
         snd_data(1) = ipadr(selected_device, 1)
@@ -586,35 +586,35 @@ Public Class Form1
         snd_data(14) = Val(gateway3.Text)
         snd_data(15) = Val(gateway4.Text)
 
-        Dim retval As UInt32 = CRC32(snd_data, 16)
+        Dim crc As UInt32 = CRC32(snd_data, 16)
 
-        snd_data(16) = retval >> 24
-        snd_data(17) = (retval >> 16) And &HFF
-        snd_data(18) = (retval >> 8) And &HFF
-        snd_data(19) = retval And &HFF
+        snd_data(16) = crc >> 24
+        snd_data(17) = (crc >> 16) And &HFF
+        snd_data(18) = (crc >> 8) And &HFF
+        snd_data(19) = crc And &HFF
 
         ' code the data
         ' Encoding and decoding algorithm
-        qq = &H2A
+        xor_key = &H2A
         For jjr As Integer = 0 To 19
-            snd_data(jjr) = snd_data(jjr) Xor qq
-            If qq > 238 Then
-                qq = (17 - (256 - qq))
+            snd_data(jjr) = snd_data(jjr) Xor xor_key
+            If xor_key > 238 Then
+                xor_key = (17 - (256 - xor_key))
             Else
-                qq = qq + 17
+                xor_key = xor_key + 17
             End If
         Next
 
         Dim sent As Boolean = False         ' Set when the data left through one of the interfaces
         For Each i In CheckedListBox2.CheckedIndices
             Try
-                Dim snd_ep As New IPEndPoint(IPAddress.Parse(CheckedListBox2.Items.Item(i).ToString), 60000)    ' Client endpoint. This is the device or the MCU
-                Dim rcv_ep As New IPEndPoint(IPAddress.Parse("255.255.255.255"), 60001)                         ' Client destination endpoint
+                Dim snd_ep As New IPEndPoint(IPAddress.Parse(CheckedListBox2.Items.Item(i).ToString), 60000)    ' Local endpoint: the checked address of this machine
+                Dim dst_ep As New IPEndPoint(IPAddress.Parse("255.255.255.255"), 60001)                         ' Client destination endpoint
 
                 ' Set the client connection
                 snd_client = New UdpClient(snd_ep)
                 snd_client.EnableBroadcast = True                                                               ' Send broacast message
-                snd_client.Send(snd_data, 20, rcv_ep)
+                snd_client.Send(snd_data, 20, dst_ep)
                 snd_client.Close()
                 sent = True
             Catch ex As Exception
